@@ -1,0 +1,9 @@
+using System.Runtime.InteropServices;
+
+namespace elrilia;
+
+/// <summary>
+/// Managed handler type for OnCreate. It is hidden from COM.
+/// </summary>
+[ComVisible(false)]
+public delegate void ICommXEvents_OnCreateEventHandler();
