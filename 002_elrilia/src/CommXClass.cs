@@ -67,4 +67,22 @@ public class CommXClass : ICommX, CommX, ICommXEvents_Event
     [DispId(26)]
     [MethodImpl(MethodImplOptions.InternalCall)]
     public virtual extern void SETDTR([In] bool Value);
+
+    public virtual extern event ICommXEvents_OnActivateEventHandler OnActivate;
+
+    public virtual extern event ICommXEvents_OnClickEventHandler OnClick;
+
+    public virtual extern event ICommXEvents_OnCreateEventHandler OnCreate;
+
+    public virtual extern event ICommXEvents_OnDblClickEventHandler OnDblClick;
+
+    public virtual extern event ICommXEvents_OnDestroyEventHandler OnDestroy;
+
+    public virtual extern event ICommXEvents_OnDeactivateEventHandler OnDeactivate;
+
+    public virtual extern event ICommXEvents_OnKeyPressEventHandler OnKeyPress;
+
+    public virtual extern event ICommXEvents_OnPaintEventHandler OnPaint;
+
+    public virtual extern event ICommXEvents_OnReceiveEventHandler OnReceive;
 }

@@ -79,6 +79,11 @@ Namespace AxMSCommLib
             End If
         End Sub
 
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            If disposing Then PortOpen = False
+            MyBase.Dispose(disposing)
+        End Sub
+
         Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
         End Sub
 
