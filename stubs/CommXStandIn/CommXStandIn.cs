@@ -17,10 +17,8 @@ public sealed class CommXStandIn : CommX, IConnectionPointContainer, IConnection
     private readonly Dictionary<int, ICommXEvents> sinks = new();
     private int lastCookie;
     private IFontDisp? font;
-
-    public bool IsOpen { get; private set; }
-
-    public bool Dtr { get; private set; }
+    private bool isOpen;
+    private bool dtr;
 
     public CommXStandIn()
     {
@@ -37,15 +35,15 @@ public sealed class CommXStandIn : CommX, IConnectionPointContainer, IConnection
 
     public void AboutBox() => Console.WriteLine("CommX stand-in: a loopback plug in place of the serial-line control");
 
-    public void OPEN() => IsOpen = true;
+    public void OPEN() => isOpen = true;
 
-    public void CLOSE() => IsOpen = false;
+    public void CLOSE() => isOpen = false;
 
-    public void SETDTR(bool Value) => Dtr = Value;
+    public void SETDTR(bool Value) => dtr = Value;
 
     public void SEND(string DATA)
     {
-        if (!IsOpen)
+        if (!isOpen)
             return;
         foreach (ICommXEvents sink in sinks.Values.ToList())
             sink.OnReceive(DATA);
