@@ -32,7 +32,7 @@ Public Class Form1
                 ClosePort.Enabled = False
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Sample2")
         End Try
     End Sub
 

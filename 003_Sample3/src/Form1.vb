@@ -37,6 +37,8 @@ Public Class Form1
 
         Catch ex As Exception
 
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Sample2")
+
         End Try
     End Sub
 
@@ -53,9 +55,8 @@ Public Class Form1
             Case Else
         End Select
 
-        ' The field is overwritten, not appended, and any non-receive event blanks it because
-        ' RxInfo stays empty.
-        RSData.Text = RxInfo
+        ' Received text is appended; a non-receive event leaves RxInfo empty and the field as it is.
+        RSData.Text &= RxInfo
     End Sub
 
 End Class

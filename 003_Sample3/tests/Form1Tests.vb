@@ -55,6 +55,20 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub DataArrivingInTwoChunksShowsWhole()
+        OpenPort1("pomiar ")
+        Dim deadline As Date = Date.Now.AddSeconds(5)
+        While Find("RSData").Text = "" AndAlso Date.Now < deadline
+            Application.DoEvents()
+        End While
+        File.AppendAllText("COM1", "42" & vbCr)
+        While Find("RSData").Text.Length < 10 AndAlso Date.Now < deadline
+            Application.DoEvents()
+        End While
+        Assert.Equal("pomiar 42" & vbCr, Find("RSData").Text)
+    End Sub
+
+    <Fact>
     Public Sub FailedOpenShowsTheMessageAndKeepsTheButtons()
         Dim caption As String = Nothing
         Dim closer As New Timer With {.Interval = 100}
