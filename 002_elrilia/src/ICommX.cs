@@ -6,10 +6,10 @@ using stdole;
 namespace elrilia;
 
 /// <summary>
-/// The flags value 4160 marks this as a dual, dispatchable interface. The member order and dispatch
+/// The flags mark this as a dual, dispatchable interface. The member order and dispatch
 /// IDs must match the type library for the vtable calls to line up.
 /// </summary>
-[TypeLibType((short)4160)]
+[TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FDispatchable)]
 [Guid("2A292623-1FE3-49F4-B209-F0A0493B1B5A")]
 [ComImport]
 public interface ICommX

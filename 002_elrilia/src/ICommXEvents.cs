@@ -4,13 +4,13 @@ using System.Runtime.InteropServices;
 namespace elrilia;
 
 /// <summary>
-/// InterfaceType 2 makes this a dispinterface, so events arrive through IDispatch.Invoke and are
+/// InterfaceIsIDispatch makes this a dispinterface, so events arrive through IDispatch.Invoke and are
 /// matched by DispId rather than by member order.
 /// </summary>
 [ComImport]
-[TypeLibType((short)4096)]
+[TypeLibType(TypeLibTypeFlags.FDispatchable)]
 [Guid("2341B69C-F11A-4C2C-803F-BA67B0D05165")]
-[InterfaceType((short)2)]
+[InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
 public interface ICommXEvents
 {
     [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
