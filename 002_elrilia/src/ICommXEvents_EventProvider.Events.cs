@@ -74,7 +74,7 @@ internal sealed partial class ICommXEvents_EventProvider
                 return;
             foreach (ICommXEvents_SinkHelper aEventSinkHelper in m_aEventSinkHelpers!)
                 m_ConnectionPoint.Unadvise(aEventSinkHelper.m_dwCookie);
-            Marshal.ReleaseComObject((object)m_ConnectionPoint);
+            Marshal.ReleaseComObject(m_ConnectionPoint);
             m_ConnectionPoint = null;
             m_aEventSinkHelpers = null;
         }

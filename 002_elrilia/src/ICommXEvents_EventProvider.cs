@@ -18,35 +18,14 @@ internal sealed partial class ICommXEvents_EventProvider : ICommXEvents_Event, I
 
     /// <summary>
     /// Called lazily under the monitor by the first add_ call, or again after the last remove_ has
-    /// released the connection point. The byte array builds the events interface IID for the
-    /// FindConnectionPoint lookup.
+    /// released the connection point. The events interface IID is what FindConnectionPoint looks up.
     /// </summary>
     private void Init()
     {
-        IConnectionPoint pCP = null;
-        Guid riid = new Guid(new byte[16]
-          {
-            (byte) 156,
-            (byte) 182,
-            (byte) 65,
-            (byte) 35,
-            (byte) 26,
-            (byte) 241,
-            (byte) 44,
-            (byte) 76,
-            (byte) 128,
-            (byte) 63,
-            (byte) 186,
-            (byte) 103,
-            (byte) 176,
-            (byte) 208,
-            (byte) 81,
-            (byte) 101
-          });
+        Guid riid = typeof(ICommXEvents).GUID;
         // FindConnectionPoint fails for a container that does not expose this source interface. In
         // that case no sink list is created.
-        m_ConnectionPointContainer.FindConnectionPoint(ref riid, out pCP);
-        m_ConnectionPoint = (IConnectionPoint)pCP;
+        m_ConnectionPointContainer.FindConnectionPoint(ref riid, out m_ConnectionPoint);
         // Created here with a fresh connection point, so the list and the connection point are
         // always null or non-null together.
         m_aEventSinkHelpers = new ArrayList();
@@ -62,15 +41,13 @@ internal sealed partial class ICommXEvents_EventProvider : ICommXEvents_Event, I
             if (m_ConnectionPoint == null)
                 Init();
             ICommXEvents_SinkHelper pUnkSink = new ICommXEvents_SinkHelper();
-            int pdwCookie = 0;
             // The sink is advised before its delegate is set, so an event that arrives in this
             // window reaches a sink whose delegates are all null and is dropped.
-            m_ConnectionPoint.Advise(pUnkSink, out pdwCookie);
-            pUnkSink.m_dwCookie = pdwCookie;
+            m_ConnectionPoint.Advise(pUnkSink, out pUnkSink.m_dwCookie);
             pUnkSink.m_OnActivateDelegate = h;
             // The list is what remove_ searches, so a sink that is advised but not added here
             // could never be unadvised.
-            m_aEventSinkHelpers.Add((object)pUnkSink);
+            m_aEventSinkHelpers.Add(pUnkSink);
         }
         finally
         {
@@ -96,7 +73,7 @@ internal sealed partial class ICommXEvents_EventProvider : ICommXEvents_Event, I
                 ICommXEvents_SinkHelper aEventSinkHelper = (ICommXEvents_SinkHelper)m_aEventSinkHelpers[index];
                 // Delegate equality compares the target and the method, so a different delegate
                 // instance wrapping the same method still matches.
-                if (aEventSinkHelper.m_OnActivateDelegate != null && aEventSinkHelper.m_OnActivateDelegate.Equals((object)h))
+                if (aEventSinkHelper.m_OnActivateDelegate != null && aEventSinkHelper.m_OnActivateDelegate.Equals(h))
                 {
                     // The sink is taken off the list before Unadvise, so it is removed from the
                     // list even if Unadvise throws.
@@ -107,10 +84,9 @@ internal sealed partial class ICommXEvents_EventProvider : ICommXEvents_Event, I
                     // the next add_ calls Init again.
                     if (count <= 1)
                     {
-                        Marshal.ReleaseComObject((object)m_ConnectionPoint);
+                        Marshal.ReleaseComObject(m_ConnectionPoint);
                         m_ConnectionPoint = null;
                         m_aEventSinkHelpers = null;
-                        break;
                     }
                     break;
                 }
@@ -130,11 +106,9 @@ internal sealed partial class ICommXEvents_EventProvider : ICommXEvents_Event, I
             if (m_ConnectionPoint == null)
                 Init();
             ICommXEvents_SinkHelper pUnkSink = new ICommXEvents_SinkHelper();
-            int pdwCookie = 0;
-            m_ConnectionPoint.Advise(pUnkSink, out pdwCookie);
-            pUnkSink.m_dwCookie = pdwCookie;
+            m_ConnectionPoint.Advise(pUnkSink, out pUnkSink.m_dwCookie);
             pUnkSink.m_OnClickDelegate = h;
-            m_aEventSinkHelpers.Add((object)pUnkSink);
+            m_aEventSinkHelpers.Add(pUnkSink);
         }
         finally
         {
@@ -153,16 +127,15 @@ internal sealed partial class ICommXEvents_EventProvider : ICommXEvents_Event, I
             for (int index = 0; index < count; ++index)
             {
                 ICommXEvents_SinkHelper aEventSinkHelper = (ICommXEvents_SinkHelper)m_aEventSinkHelpers[index];
-                if (aEventSinkHelper.m_OnClickDelegate != null && aEventSinkHelper.m_OnClickDelegate.Equals((object)h))
+                if (aEventSinkHelper.m_OnClickDelegate != null && aEventSinkHelper.m_OnClickDelegate.Equals(h))
                 {
                     m_aEventSinkHelpers.RemoveAt(index);
                     m_ConnectionPoint.Unadvise(aEventSinkHelper.m_dwCookie);
                     if (count <= 1)
                     {
-                        Marshal.ReleaseComObject((object)m_ConnectionPoint);
+                        Marshal.ReleaseComObject(m_ConnectionPoint);
                         m_ConnectionPoint = null;
                         m_aEventSinkHelpers = null;
-                        break;
                     }
                     break;
                 }
@@ -182,11 +155,9 @@ internal sealed partial class ICommXEvents_EventProvider : ICommXEvents_Event, I
             if (m_ConnectionPoint == null)
                 Init();
             ICommXEvents_SinkHelper pUnkSink = new ICommXEvents_SinkHelper();
-            int pdwCookie = 0;
-            m_ConnectionPoint.Advise(pUnkSink, out pdwCookie);
-            pUnkSink.m_dwCookie = pdwCookie;
+            m_ConnectionPoint.Advise(pUnkSink, out pUnkSink.m_dwCookie);
             pUnkSink.m_OnCreateDelegate = h;
-            m_aEventSinkHelpers.Add((object)pUnkSink);
+            m_aEventSinkHelpers.Add(pUnkSink);
         }
         finally
         {
@@ -205,16 +176,15 @@ internal sealed partial class ICommXEvents_EventProvider : ICommXEvents_Event, I
             for (int index = 0; index < count; ++index)
             {
                 ICommXEvents_SinkHelper aEventSinkHelper = (ICommXEvents_SinkHelper)m_aEventSinkHelpers[index];
-                if (aEventSinkHelper.m_OnCreateDelegate != null && aEventSinkHelper.m_OnCreateDelegate.Equals((object)h))
+                if (aEventSinkHelper.m_OnCreateDelegate != null && aEventSinkHelper.m_OnCreateDelegate.Equals(h))
                 {
                     m_aEventSinkHelpers.RemoveAt(index);
                     m_ConnectionPoint.Unadvise(aEventSinkHelper.m_dwCookie);
                     if (count <= 1)
                     {
-                        Marshal.ReleaseComObject((object)m_ConnectionPoint);
+                        Marshal.ReleaseComObject(m_ConnectionPoint);
                         m_ConnectionPoint = null;
                         m_aEventSinkHelpers = null;
-                        break;
                     }
                     break;
                 }
@@ -234,11 +204,9 @@ internal sealed partial class ICommXEvents_EventProvider : ICommXEvents_Event, I
             if (m_ConnectionPoint == null)
                 Init();
             ICommXEvents_SinkHelper pUnkSink = new ICommXEvents_SinkHelper();
-            int pdwCookie = 0;
-            m_ConnectionPoint.Advise(pUnkSink, out pdwCookie);
-            pUnkSink.m_dwCookie = pdwCookie;
+            m_ConnectionPoint.Advise(pUnkSink, out pUnkSink.m_dwCookie);
             pUnkSink.m_OnDblClickDelegate = h;
-            m_aEventSinkHelpers.Add((object)pUnkSink);
+            m_aEventSinkHelpers.Add(pUnkSink);
         }
         finally
         {
@@ -257,16 +225,15 @@ internal sealed partial class ICommXEvents_EventProvider : ICommXEvents_Event, I
             for (int index = 0; index < count; ++index)
             {
                 ICommXEvents_SinkHelper aEventSinkHelper = (ICommXEvents_SinkHelper)m_aEventSinkHelpers[index];
-                if (aEventSinkHelper.m_OnDblClickDelegate != null && aEventSinkHelper.m_OnDblClickDelegate.Equals((object)h))
+                if (aEventSinkHelper.m_OnDblClickDelegate != null && aEventSinkHelper.m_OnDblClickDelegate.Equals(h))
                 {
                     m_aEventSinkHelpers.RemoveAt(index);
                     m_ConnectionPoint.Unadvise(aEventSinkHelper.m_dwCookie);
                     if (count <= 1)
                     {
-                        Marshal.ReleaseComObject((object)m_ConnectionPoint);
+                        Marshal.ReleaseComObject(m_ConnectionPoint);
                         m_ConnectionPoint = null;
                         m_aEventSinkHelpers = null;
-                        break;
                     }
                     break;
                 }
@@ -286,11 +253,9 @@ internal sealed partial class ICommXEvents_EventProvider : ICommXEvents_Event, I
             if (m_ConnectionPoint == null)
                 Init();
             ICommXEvents_SinkHelper pUnkSink = new ICommXEvents_SinkHelper();
-            int pdwCookie = 0;
-            m_ConnectionPoint.Advise(pUnkSink, out pdwCookie);
-            pUnkSink.m_dwCookie = pdwCookie;
+            m_ConnectionPoint.Advise(pUnkSink, out pUnkSink.m_dwCookie);
             pUnkSink.m_OnDestroyDelegate = h;
-            m_aEventSinkHelpers.Add((object)pUnkSink);
+            m_aEventSinkHelpers.Add(pUnkSink);
         }
         finally
         {
@@ -309,16 +274,15 @@ internal sealed partial class ICommXEvents_EventProvider : ICommXEvents_Event, I
             for (int index = 0; index < count; ++index)
             {
                 ICommXEvents_SinkHelper aEventSinkHelper = (ICommXEvents_SinkHelper)m_aEventSinkHelpers[index];
-                if (aEventSinkHelper.m_OnDestroyDelegate != null && aEventSinkHelper.m_OnDestroyDelegate.Equals((object)h))
+                if (aEventSinkHelper.m_OnDestroyDelegate != null && aEventSinkHelper.m_OnDestroyDelegate.Equals(h))
                 {
                     m_aEventSinkHelpers.RemoveAt(index);
                     m_ConnectionPoint.Unadvise(aEventSinkHelper.m_dwCookie);
                     if (count <= 1)
                     {
-                        Marshal.ReleaseComObject((object)m_ConnectionPoint);
+                        Marshal.ReleaseComObject(m_ConnectionPoint);
                         m_ConnectionPoint = null;
                         m_aEventSinkHelpers = null;
-                        break;
                     }
                     break;
                 }
@@ -338,11 +302,9 @@ internal sealed partial class ICommXEvents_EventProvider : ICommXEvents_Event, I
             if (m_ConnectionPoint == null)
                 Init();
             ICommXEvents_SinkHelper pUnkSink = new ICommXEvents_SinkHelper();
-            int pdwCookie = 0;
-            m_ConnectionPoint.Advise(pUnkSink, out pdwCookie);
-            pUnkSink.m_dwCookie = pdwCookie;
+            m_ConnectionPoint.Advise(pUnkSink, out pUnkSink.m_dwCookie);
             pUnkSink.m_OnDeactivateDelegate = h;
-            m_aEventSinkHelpers.Add((object)pUnkSink);
+            m_aEventSinkHelpers.Add(pUnkSink);
         }
         finally
         {
@@ -361,16 +323,15 @@ internal sealed partial class ICommXEvents_EventProvider : ICommXEvents_Event, I
             for (int index = 0; index < count; ++index)
             {
                 ICommXEvents_SinkHelper aEventSinkHelper = (ICommXEvents_SinkHelper)m_aEventSinkHelpers[index];
-                if (aEventSinkHelper.m_OnDeactivateDelegate != null && aEventSinkHelper.m_OnDeactivateDelegate.Equals((object)h))
+                if (aEventSinkHelper.m_OnDeactivateDelegate != null && aEventSinkHelper.m_OnDeactivateDelegate.Equals(h))
                 {
                     m_aEventSinkHelpers.RemoveAt(index);
                     m_ConnectionPoint.Unadvise(aEventSinkHelper.m_dwCookie);
                     if (count <= 1)
                     {
-                        Marshal.ReleaseComObject((object)m_ConnectionPoint);
+                        Marshal.ReleaseComObject(m_ConnectionPoint);
                         m_ConnectionPoint = null;
                         m_aEventSinkHelpers = null;
-                        break;
                     }
                     break;
                 }
@@ -390,11 +351,9 @@ internal sealed partial class ICommXEvents_EventProvider : ICommXEvents_Event, I
             if (m_ConnectionPoint == null)
                 Init();
             ICommXEvents_SinkHelper pUnkSink = new ICommXEvents_SinkHelper();
-            int pdwCookie = 0;
-            m_ConnectionPoint.Advise(pUnkSink, out pdwCookie);
-            pUnkSink.m_dwCookie = pdwCookie;
+            m_ConnectionPoint.Advise(pUnkSink, out pUnkSink.m_dwCookie);
             pUnkSink.m_OnKeyPressDelegate = h;
-            m_aEventSinkHelpers.Add((object)pUnkSink);
+            m_aEventSinkHelpers.Add(pUnkSink);
         }
         finally
         {
@@ -413,16 +372,15 @@ internal sealed partial class ICommXEvents_EventProvider : ICommXEvents_Event, I
             for (int index = 0; index < count; ++index)
             {
                 ICommXEvents_SinkHelper aEventSinkHelper = (ICommXEvents_SinkHelper)m_aEventSinkHelpers[index];
-                if (aEventSinkHelper.m_OnKeyPressDelegate != null && aEventSinkHelper.m_OnKeyPressDelegate.Equals((object)h))
+                if (aEventSinkHelper.m_OnKeyPressDelegate != null && aEventSinkHelper.m_OnKeyPressDelegate.Equals(h))
                 {
                     m_aEventSinkHelpers.RemoveAt(index);
                     m_ConnectionPoint.Unadvise(aEventSinkHelper.m_dwCookie);
                     if (count <= 1)
                     {
-                        Marshal.ReleaseComObject((object)m_ConnectionPoint);
+                        Marshal.ReleaseComObject(m_ConnectionPoint);
                         m_ConnectionPoint = null;
                         m_aEventSinkHelpers = null;
-                        break;
                     }
                     break;
                 }
@@ -442,11 +400,9 @@ internal sealed partial class ICommXEvents_EventProvider : ICommXEvents_Event, I
             if (m_ConnectionPoint == null)
                 Init();
             ICommXEvents_SinkHelper pUnkSink = new ICommXEvents_SinkHelper();
-            int pdwCookie = 0;
-            m_ConnectionPoint.Advise(pUnkSink, out pdwCookie);
-            pUnkSink.m_dwCookie = pdwCookie;
+            m_ConnectionPoint.Advise(pUnkSink, out pUnkSink.m_dwCookie);
             pUnkSink.m_OnPaintDelegate = h;
-            m_aEventSinkHelpers.Add((object)pUnkSink);
+            m_aEventSinkHelpers.Add(pUnkSink);
         }
         finally
         {
@@ -465,16 +421,15 @@ internal sealed partial class ICommXEvents_EventProvider : ICommXEvents_Event, I
             for (int index = 0; index < count; ++index)
             {
                 ICommXEvents_SinkHelper aEventSinkHelper = (ICommXEvents_SinkHelper)m_aEventSinkHelpers[index];
-                if (aEventSinkHelper.m_OnPaintDelegate != null && aEventSinkHelper.m_OnPaintDelegate.Equals((object)h))
+                if (aEventSinkHelper.m_OnPaintDelegate != null && aEventSinkHelper.m_OnPaintDelegate.Equals(h))
                 {
                     m_aEventSinkHelpers.RemoveAt(index);
                     m_ConnectionPoint.Unadvise(aEventSinkHelper.m_dwCookie);
                     if (count <= 1)
                     {
-                        Marshal.ReleaseComObject((object)m_ConnectionPoint);
+                        Marshal.ReleaseComObject(m_ConnectionPoint);
                         m_ConnectionPoint = null;
                         m_aEventSinkHelpers = null;
-                        break;
                     }
                     break;
                 }
@@ -494,11 +449,9 @@ internal sealed partial class ICommXEvents_EventProvider : ICommXEvents_Event, I
             if (m_ConnectionPoint == null)
                 Init();
             ICommXEvents_SinkHelper pUnkSink = new ICommXEvents_SinkHelper();
-            int pdwCookie = 0;
-            m_ConnectionPoint.Advise(pUnkSink, out pdwCookie);
-            pUnkSink.m_dwCookie = pdwCookie;
+            m_ConnectionPoint.Advise(pUnkSink, out pUnkSink.m_dwCookie);
             pUnkSink.m_OnReceiveDelegate = h;
-            m_aEventSinkHelpers.Add((object)pUnkSink);
+            m_aEventSinkHelpers.Add(pUnkSink);
         }
         finally
         {
@@ -517,16 +470,15 @@ internal sealed partial class ICommXEvents_EventProvider : ICommXEvents_Event, I
             for (int index = 0; index < count; ++index)
             {
                 ICommXEvents_SinkHelper aEventSinkHelper = (ICommXEvents_SinkHelper)m_aEventSinkHelpers[index];
-                if (aEventSinkHelper.m_OnReceiveDelegate != null && aEventSinkHelper.m_OnReceiveDelegate.Equals((object)h))
+                if (aEventSinkHelper.m_OnReceiveDelegate != null && aEventSinkHelper.m_OnReceiveDelegate.Equals(h))
                 {
                     m_aEventSinkHelpers.RemoveAt(index);
                     m_ConnectionPoint.Unadvise(aEventSinkHelper.m_dwCookie);
                     if (count <= 1)
                     {
-                        Marshal.ReleaseComObject((object)m_ConnectionPoint);
+                        Marshal.ReleaseComObject(m_ConnectionPoint);
                         m_ConnectionPoint = null;
                         m_aEventSinkHelpers = null;
-                        break;
                     }
                     break;
                 }
